@@ -7,13 +7,13 @@ Public Class Form1
     ''' </summary>
     Private Sub ReadIni(ByVal TPF As String)
         Dim TPF_Ini As New IniFile(TPF)
-        Dim ServerName = TPF_Ini.GetString("HOST", "SERVER", "INVALID")
+        Dim ServerName = TPF_Ini.IniReadValue("HOST", "SERVER", "INVALID")
 
         If ServerName = "INVALID" Then
-            ServerName = TPF_Ini.GetString("HOST", "HOST_URLSERVER", "INVALID")
+            ServerName = TPF_Ini.IniReadValue("HOST", "HOST_URLSERVER", "INVALID")
         End If
 
-        Dim IPAddress = TPF_Ini.GetString("HOST", "IPADDRESS", "INVALID")
+        Dim IPAddress = TPF_Ini.IniReadValue("HOST", "IPADDRESS", "INVALID")
         Dim tempRow() As String = {TPF, ServerName, IPAddress}
         DataGridView1.Rows.Add(tempRow)
     End Sub
@@ -21,8 +21,8 @@ Public Class Form1
     Private Sub WriteIni(ByVal TPF As String, ByVal ServerName As String, ByVal IPAddress As String)
         Dim TPF_Ini As New IniFile(TPF)
 
-        TPF_Ini.WriteString("HOST", "SERVER", ServerName)
-        TPF_Ini.WriteString("HOST", "IPADDRESS", IPAddress)
+        TPF_Ini.IniWriteValue("HOST", "SERVER", ServerName)
+        TPF_Ini.IniWriteValue("HOST", "IPADDRESS", IPAddress)
     End Sub
 
     Private Sub RefreshTPFs()

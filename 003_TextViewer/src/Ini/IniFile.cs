@@ -36,14 +36,13 @@ namespace Ini
 
 		/// <summary>
 		/// Retrieves a string from a key within a section and
-		/// returns the string, or an empty string if it is missing.
+		/// returns the string, or Default (an empty string unless given) if it is missing.
 		/// </summary>
-		public string IniReadValue(string Section, string Key)
+		public string IniReadValue(string Section, string Key, string Default = "")
 		{
-			// Values longer than the 255-character buffer come back cut short. A missing key gives
-			// the empty default.
+			// Values longer than the 255-character buffer come back cut short.
 			StringBuilder RetVal = new StringBuilder(255);
-			int i=GetPrivateProfileString(Section, Key, "", RetVal, 255, path);
+			int i=GetPrivateProfileString(Section, Key, Default, RetVal, 255, path);
 			return RetVal.ToString();
 		}
 	}
