@@ -76,11 +76,24 @@ Public Class Form1Tests
               End Sub)
     End Sub
 
-    <Fact>
-    Public Sub ChangeEditsEachSelectedRowThroughTheDialog()
+    Private Shared Sub ThreeFiles()
         Tpf("ONE.TPF", "[HOST]", "SERVER=alpha", "IPADDRESS=127.0.0.11")
         Tpf("TWO.TPF", "[HOST]", "SERVER=beta", "IPADDRESS=127.0.0.12")
         Tpf("THREE.TPF", "[HOST]", "SERVER=gamma", "IPADDRESS=127.0.0.13")
+    End Sub
+
+    ''' <summary>Selects every row but TWO.TPF's.</summary>
+    Private Shared Function SelectAllButTwo(ByVal form As Form) As Form1
+        Dim main = DirectCast(form, Form1)
+        For Each row As DataGridViewRow In main.DataGridView1.Rows
+            row.Selected = CStr(row.Cells(0).Value) <> "/C:/TWS/TWO.TPF"
+        Next
+        Return main
+    End Function
+
+    <Fact>
+    Public Sub ChangeEditsEachSelectedRowThroughTheDialog()
+        ThreeFiles()
         Dim shown As New List(Of String)
         Dim answer = Sub(dialog As Form)
                          Dim settings = DirectCast(dialog, Dialog1)
@@ -89,11 +102,7 @@ Public Class Form1Tests
                          Ui.Press(dialog, "OK")
                      End Sub
         Start(Sub(form)
-                  Dim main = DirectCast(form, Form1)
-                  main.DataGridView1.ClearSelection()
-                  For Each row As DataGridViewRow In main.DataGridView1.Rows
-                      row.Selected = CStr(row.Cells(0).Value) <> "/C:/TWS/TWO.TPF"
-                  Next
+                  Dim main = SelectAllButTwo(form)
                   main.Button_Change.PerformClick()
               End Sub,
               answer, answer,
@@ -107,15 +116,9 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub DeleteRemovesTheSelectedRowsOnlyAfterYes()
-        Tpf("ONE.TPF", "[HOST]", "SERVER=alpha", "IPADDRESS=127.0.0.11")
-        Tpf("TWO.TPF", "[HOST]", "SERVER=beta", "IPADDRESS=127.0.0.12")
-        Tpf("THREE.TPF", "[HOST]", "SERVER=gamma", "IPADDRESS=127.0.0.13")
+        ThreeFiles()
         Start(Sub(form)
-                  Dim main = DirectCast(form, Form1)
-                  main.DataGridView1.ClearSelection()
-                  For Each row As DataGridViewRow In main.DataGridView1.Rows
-                      row.Selected = CStr(row.Cells(0).Value) <> "/C:/TWS/TWO.TPF"
-                  Next
+                  Dim main = SelectAllButTwo(form)
                   main.Button_Delete.PerformClick()
               End Sub,
               Sub(box)
