@@ -57,10 +57,7 @@ Public Class Form1Tests
     Public Sub AddRefusesABlankFileNameAndAddsTheRow()
         Start(Sub(form) DirectCast(form, Form1).Button_Add.PerformClick(),
               Sub(dialog) Ui.Press(dialog, "OK"),
-              Sub(box)
-                  Assert.Equal("File Name can not be left blank.", Ui.Message(box))
-                  Ui.Press(box, "OK")
-              End Sub,
+              Ui.Answer("File Name can not be left blank."),
               Sub(dialog)
                   Dim settings = DirectCast(dialog, Dialog1)
                   settings.TextBox_FileName.Text = "C:\TWS\NEW.TPF"
@@ -121,10 +118,7 @@ Public Class Form1Tests
                   Dim main = SelectAllButTwo(form)
                   main.Button_Delete.PerformClick()
               End Sub,
-              Sub(box)
-                  Assert.Equal("Remove selected files from the list?", Ui.Message(box))
-                  Ui.Press(box, "No")
-              End Sub,
+              Ui.Answer("Remove selected files from the list?", "No"),
               Sub(form)
                   Assert.Equal(3, Rows(form).Length)
                   DirectCast(form, Form1).Button_Delete.PerformClick()
@@ -153,10 +147,7 @@ Public Class Form1Tests
                   Assert.StartsWith("COMMIT CHANGES?", Ui.Message(box))
                   Ui.Press(box, "Yes")
               End Sub,
-              Sub(box)
-                  Assert.Equal("Done!  No Errors.", Ui.Message(box))
-                  Ui.Press(box, "OK")
-              End Sub,
+              Ui.Answer("Done!  No Errors."),
               Sub(form)
                   Assert.Equal({"/C:/TWS/NEW.TPF|omega|127.0.0.20", "/C:/TWS/ONE.TPF|alpha|127.0.0.11"}, Rows(form))
                   Assert.Equal("TPF Manager", form.Text)
@@ -175,10 +166,7 @@ Public Class Form1Tests
                   main.Button_Rebuild.PerformClick()
               End Sub,
               Sub(box) Ui.Press(box, "Yes"),
-              Sub(box)
-                  Assert.Equal("Error in Rebuilding Process: Please Select or create a Template file.", Ui.Message(box))
-                  Ui.Press(box, "OK")
-              End Sub,
+              Ui.Answer("Error in Rebuilding Process: Please Select or create a Template file."),
               Sub(form)
                   IO.File.WriteAllText(Folder & "USER.TEMPLATE", "[HOST]")
                   main.TextBox_Template.Text = Folder & "USER.TEMPLATE"
@@ -186,10 +174,7 @@ Public Class Form1Tests
                   main.Button_Rebuild.PerformClick()
               End Sub,
               Sub(box) Ui.Press(box, "Yes"),
-              Sub(box)
-                  Assert.Equal("Error in Rebuilding Process: Missing File Name!", Ui.Message(box))
-                  Ui.Press(box, "OK")
-              End Sub,
+              Ui.Answer("Error in Rebuilding Process: Missing File Name!"),
               Sub(form)
                   Assert.True(IO.File.Exists(Folder & "ONE.TPF"))
                   Assert.Equal("TPF Manager - (UNSAVED)", form.Text)

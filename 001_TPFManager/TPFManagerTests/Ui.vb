@@ -53,6 +53,14 @@ Friend Module Ui
         timer.Start()
     End Sub
 
+    ''' <summary>A step for a message box: checks its text, then clicks the button of that caption.</summary>
+    Public Function Answer(ByVal text As String, Optional ByVal button As String = "OK") As Action(Of Form)
+        Return Sub(box)
+                   Assert.Equal(text, Message(box))
+                   Press(box, button)
+               End Sub
+    End Function
+
     ''' <summary>The text of a message box, or else the window's title.</summary>
     Public Function Message(ByVal box As Form) As String
         Dim text = box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)

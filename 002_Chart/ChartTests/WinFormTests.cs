@@ -65,11 +65,8 @@ public class WinFormTests
 	[Fact]
 	public void MainRefusesAMissingFileAndNoArgument()
 	{
-		string missing = null, usage = null;
-		Ui.Run(Ui.Main(typeof(WinForm), "missing.dat"), box => { missing = Ui.Message(box); Ui.Press(box, "OK"); });
-		Ui.Run(Ui.Main(typeof(WinForm)), box => { usage = Ui.Message(box); Ui.Press(box, "OK"); });
-		Assert.Equal("Invalid Filename!  MISSING.DAT", missing);
-		Assert.Equal("No file specified!\nUsage: \"sbchart.exe <file>\"", usage);
+		Ui.Run(Ui.Main(typeof(WinForm), "missing.dat"), Ui.Answer("Invalid Filename!  MISSING.DAT"));
+		Ui.Run(Ui.Main(typeof(WinForm)), Ui.Answer("No file specified!\nUsage: \"sbchart.exe <file>\""));
 	}
 
 	[Fact]

@@ -91,8 +91,18 @@ internal static class Ui
 		control.GetType().GetMethod(method, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(control, new object[] { args });
 	}
 
+	/// <summary>A step for a message box: checks its text, then clicks the button of that caption.</summary>
+	public static Action<Form> Answer(string message, string button = "OK")
+	{
+		return box =>
+		{
+			Assert.Equal(message, Message(box));
+			Press(box, button);
+		};
+	}
+
 	/// <summary>The text of a message box, or else the window's title.</summary>
-	public static string Message(Form box)
+	private static string Message(Form box)
 	{
 		FieldInfo text = box.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance);
 		return text != null ? (string)text.GetValue(box) : box.Text;

@@ -41,11 +41,8 @@ public class ViewerTests
 	[Fact]
 	public void MainRefusesAMissingFileAndNoArgument()
 	{
-		string missing = null, usage = null;
-		Ui.Run(Ui.Main(typeof(WinForm), "missing.txt"), box => { missing = Ui.Message(box); Ui.Press(box, "OK"); });
-		Ui.Run(Ui.Main(typeof(WinForm)), box => { usage = Ui.Message(box); Ui.Press(box, "OK"); });
-		Assert.Equal("Invalid Filename!  MISSING.TXT", missing);
-		Assert.Equal("No file specified!\nUsage: \"belsanix.exe <file>\"", usage);
+		Ui.Run(Ui.Main(typeof(WinForm), "missing.txt"), Ui.Answer("Invalid Filename!  MISSING.TXT"));
+		Ui.Run(Ui.Main(typeof(WinForm)), Ui.Answer("No file specified!\nUsage: \"belsanix.exe <file>\""));
 	}
 
 	[Fact]
@@ -170,11 +167,7 @@ public class ViewerTests
 				Assert.True(Menu(form, "menuItemSaveOnExit").Checked);
 				Menu(form, "menuItemRestore").PerformClick();
 			},
-			box =>
-			{
-				Assert.Equal("Settings will be reset when you restart application", Ui.Message(box));
-				Ui.Press(box, "OK");
-			},
+			Ui.Answer("Settings will be reset when you restart application"),
 			form =>
 			{
 				Assert.False(Menu(form, "menuItemSaveOnExit").Checked);
