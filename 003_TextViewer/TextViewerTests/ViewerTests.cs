@@ -2,6 +2,7 @@ using System;
 using System.Diagnostics;
 using System.Drawing;
 using System.IO;
+using System.Linq;
 using System.Threading;
 using System.Windows.Forms;
 using Microsoft.Win32;
@@ -179,11 +180,12 @@ public class ViewerTests
 	[Fact]
 	public void AClickedLinkStartsTheRegisteredBrowser()
 	{
-		string browser = "/tmp/belsanix-browser.exe", opened = "/tmp/belsanix-browser.out";
+		string browser = "/tmp/belsanix-browser.exe", opened = "/tmp/belsanix-browser.out", command = @"HTTP\shell\open\command";
+		string created = new[] { "HTTP", @"HTTP\shell", @"HTTP\shell\open", command }.FirstOrDefault(k => Registry.ClassesRoot.OpenSubKey(k) == null);
 		File.Delete(opened);
 		File.WriteAllText(browser, "#!/bin/sh\necho \"$1\" > " + opened + "\n");
 		Process.Start("chmod", "+x " + browser).WaitForExit();
-		using (RegistryKey key = Registry.ClassesRoot.CreateSubKey(@"HTTP\shell\open\command"))
+		using (RegistryKey key = Registry.ClassesRoot.CreateSubKey(command))
 		{
 			object before = key.GetValue(null);
 			key.SetValue(null, "\"" + browser + "\" \"%1\"");
@@ -195,14 +197,17 @@ public class ViewerTests
 						Ui.Raise(Ui.Field<RichTextBox>(form, "richTextBox1"), "OnLinkClicked", new LinkClickedEventArgs("http://example.com/page"));
 						form.Close();
 					});
+				for (int i = 0; i < 100 && !File.Exists(opened); i++) Thread.Sleep(100);
+				Assert.Equal("http://example.com/page\n", File.ReadAllText(opened));
 			}
 			finally
 			{
-				if (before == null) key.DeleteValue("", false);
+				if (created != null) Registry.ClassesRoot.DeleteSubKeyTree(created);
+				else if (before == null) key.DeleteValue("", false);
 				else key.SetValue(null, before);
+				File.Delete(browser);
+				File.Delete(opened);
 			}
 		}
-		for (int i = 0; i < 100 && !File.Exists(opened); i++) Thread.Sleep(100);
-		Assert.Equal("http://example.com/page\n", File.ReadAllText(opened));
 	}
 }
