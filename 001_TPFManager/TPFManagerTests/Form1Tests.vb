@@ -140,6 +140,7 @@ Public Class Form1Tests
                   Dim main = DirectCast(form, Form1)
                   main.DataGridView1.Rows.RemoveAt(main.DataGridView1.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = "/C:/TWS/TWO.TPF").Index)
                   main.DataGridView1.Rows.Add("C:\TWS\NEW.TPF", "omega", "127.0.0.20")
+                  main.DataGridView1.Rows.Add("PLAIN.TPF", "psi", "127.0.0.21")
                   main.TextBox_Template.Text = Folder & "USER.TEMPLATE"
                   main.Button_Rebuild.PerformClick()
               End Sub,
@@ -149,11 +150,11 @@ Public Class Form1Tests
               End Sub,
               Ui.Answer("Done!  No Errors."),
               Sub(form)
-                  Assert.Equal({"/C:/TWS/NEW.TPF|omega|127.0.0.20", "/C:/TWS/ONE.TPF|alpha|127.0.0.11"}, Rows(form))
+                  Assert.Equal({"/C:/TWS/NEW.TPF|omega|127.0.0.20", "/C:/TWS/ONE.TPF|alpha|127.0.0.11", "/C:/TWS/PLAIN.TPF|psi|127.0.0.21"}, Rows(form))
                   Assert.Equal("TPF Manager", form.Text)
                   form.Close()
               End Sub)
-        Assert.Equal({"NEW.TPF", "ONE.TPF", "USER.TEMPLATE"}, IO.Directory.GetFiles(Folder).Select(Function(f) IO.Path.GetFileName(f)).OrderBy(Function(f) f))
+        Assert.Equal({"NEW.TPF", "ONE.TPF", "PLAIN.TPF", "USER.TEMPLATE"}, IO.Directory.GetFiles(Folder).Select(Function(f) IO.Path.GetFileName(f)).OrderBy(Function(f) f))
         Assert.Equal("[HOST]" & vbCrLf & "SERVER=alpha" & vbCrLf & "IPADDRESS=127.0.0.11" & vbCrLf & "[OPTIONS]" & vbCrLf & "RETRY=3" & vbCrLf, IO.File.ReadAllText(Folder & "ONE.TPF"))
     End Sub
 

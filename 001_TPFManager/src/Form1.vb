@@ -70,13 +70,16 @@ Public Class Form1
                     Next
 
                     For Each row As DataGridViewRow In DataGridView1.Rows
+                        ' A plain file name, as the dialog may give, is put in the TPF folder.
+                        Dim TPF = CStr(row.Cells(0).Value)
+                        If Not TPF Like "*[\/]*" Then TPF = IO.Path.Combine(TextBox_Path.Text, TPF)
                         ' The template must be copied first. Writing the two values afterwards
                         ' keeps the template's own values from replacing them.
-                        My.Computer.FileSystem.CopyFile(TextBox_Template.Text, CStr(row.Cells(0).Value), True)
+                        My.Computer.FileSystem.CopyFile(TextBox_Template.Text, TPF, True)
                         ' Only SERVER and IPADDRESS are set. A file first read through
                         ' HOST_URLSERVER also gains a SERVER key, and a row showing INVALID writes
                         ' that text back.
-                        WriteIni(CStr(row.Cells(0).Value), CStr(row.Cells(1).Value), CStr(row.Cells(2).Value))
+                        WriteIni(TPF, CStr(row.Cells(1).Value), CStr(row.Cells(2).Value))
                     Next
                 End If
             Else
