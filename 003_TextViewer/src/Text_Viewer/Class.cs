@@ -59,7 +59,9 @@ namespace Text_Viewer
                                 else
                                 {
                                     // With no break character, the word is split exactly where it
-                                    // stops fitting.
+                                    // stops fitting, but after at least one character, so that the
+                                    // text always gets shorter.
+                                    wrapAt = Math.Max(wrapAt, 1);
                                     wrappedLines.Add(workingText.Substring(0, wrapAt));
                                     workingText = workingText.Substring(wrapAt);
                                 }
