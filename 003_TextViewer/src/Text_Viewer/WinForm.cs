@@ -27,12 +27,12 @@ namespace Text_Viewer
 		private System.Windows.Forms.MenuItem menuItemBackground;
 		private System.Windows.Forms.MenuItem menuItemRestore;
 		private System.Windows.Forms.MenuItem menuItemSaveOnExit;
-		private System.Windows.Forms.MenuItem menuItemOpen0;
+		private System.Windows.Forms.MenuItem menuItemUnusedSeparator;
 		private System.Windows.Forms.MenuItem menuItemWidth;
-		private System.Windows.Forms.MenuItem menuItemOpen2;
-		private System.Windows.Forms.MenuItem menuItemFile8;
-		private System.Windows.Forms.MenuItem menuItemFile1;
-		private System.Windows.Forms.MenuItem menuItemFile5;
+		private System.Windows.Forms.MenuItem menuItemViewSeparator2;
+		private System.Windows.Forms.MenuItem menuItemUnused;
+		private System.Windows.Forms.MenuItem menuItemFileSeparator;
+		private System.Windows.Forms.MenuItem menuItemViewSeparator1;
 		static string currentFile="";
 		private System.ComponentModel.Container components;
 		private IniFile ini;
@@ -67,18 +67,18 @@ namespace Text_Viewer
 			this.menuItemRestore = new System.Windows.Forms.MenuItem();
 			this.menuItemSave = new System.Windows.Forms.MenuItem();
 			this.menuItemSaveOnExit = new System.Windows.Forms.MenuItem();
-			this.menuItemFile1 = new System.Windows.Forms.MenuItem();
+			this.menuItemFileSeparator = new System.Windows.Forms.MenuItem();
 			this.menuItemExit = new System.Windows.Forms.MenuItem();
 			this.menuItemView = new System.Windows.Forms.MenuItem();
 			this.menuItemFont = new System.Windows.Forms.MenuItem();
-			this.menuItemFile5 = new System.Windows.Forms.MenuItem();
+			this.menuItemViewSeparator1 = new System.Windows.Forms.MenuItem();
 			this.menuItemWidth = new System.Windows.Forms.MenuItem();
-			this.menuItemOpen2 = new System.Windows.Forms.MenuItem();
+			this.menuItemViewSeparator2 = new System.Windows.Forms.MenuItem();
 			this.menuItemBackground = new System.Windows.Forms.MenuItem();
 			this.fontDialog1 = new System.Windows.Forms.FontDialog();
 			this.colorDialog1 = new System.Windows.Forms.ColorDialog();
-			this.menuItemFile8 = new System.Windows.Forms.MenuItem();
-			this.menuItemOpen0 = new System.Windows.Forms.MenuItem();
+			this.menuItemUnused = new System.Windows.Forms.MenuItem();
+			this.menuItemUnusedSeparator = new System.Windows.Forms.MenuItem();
 			this.SuspendLayout();
 			// 
 			// richTextBox1
@@ -118,7 +118,7 @@ namespace Text_Viewer
 																						 this.menuItemRestore,
 																						 this.menuItemSave,
 																						 this.menuItemSaveOnExit,
-																						 this.menuItemFile1,
+																						 this.menuItemFileSeparator,
 																						 this.menuItemExit});
 			this.menuItemFile.Text = "&File";
 			// 
@@ -140,10 +140,10 @@ namespace Text_Viewer
 			this.menuItemSaveOnExit.Text = "Save Settings on &Exit";
 			this.menuItemSaveOnExit.Click += new System.EventHandler(this.menuItemSaveOnExit_Click);
 			// 
-			// menuItemFile1
+			// menuItemFileSeparator
 			// 
-			this.menuItemFile1.Index = 3;
-			this.menuItemFile1.Text = "-";
+			this.menuItemFileSeparator.Index = 3;
+			this.menuItemFileSeparator.Text = "-";
 			// 
 			// menuItemExit
 			// 
@@ -156,9 +156,9 @@ namespace Text_Viewer
 			this.menuItemView.Index = 1;
 			this.menuItemView.MenuItems.AddRange(new System.Windows.Forms.MenuItem[] {
 																						 this.menuItemFont,
-																						 this.menuItemFile5,
+																						 this.menuItemViewSeparator1,
 																						 this.menuItemWidth,
-																						 this.menuItemOpen2,
+																						 this.menuItemViewSeparator2,
 																						 this.menuItemBackground});
 			this.menuItemView.Text = "View";
 			// 
@@ -168,10 +168,10 @@ namespace Text_Viewer
 			this.menuItemFont.Text = "&Font";
 			this.menuItemFont.Click += new System.EventHandler(this.menuItemFont_Click);
 			// 
-			// menuItemFile5
+			// menuItemViewSeparator1
 			// 
-			this.menuItemFile5.Index = 1;
-			this.menuItemFile5.Text = "-";
+			this.menuItemViewSeparator1.Index = 1;
+			this.menuItemViewSeparator1.Text = "-";
 			// 
 			// menuItemWidth
 			// 
@@ -179,10 +179,10 @@ namespace Text_Viewer
 			this.menuItemWidth.Text = "Full Screen &Width";
 			this.menuItemWidth.Click += new System.EventHandler(this.menuItemWidth_Click);
 			// 
-			// menuItemOpen2
+			// menuItemViewSeparator2
 			// 
-			this.menuItemOpen2.Index = 3;
-			this.menuItemOpen2.Text = "-";
+			this.menuItemViewSeparator2.Index = 3;
+			this.menuItemViewSeparator2.Text = "-";
 			// 
 			// menuItemBackground
 			// 
@@ -195,15 +195,15 @@ namespace Text_Viewer
 			this.fontDialog1.FixedPitchOnly = true;
 			this.fontDialog1.ShowColor = true;
 			// 
-			// menuItemFile8
+			// menuItemUnused
 			// 
-			this.menuItemFile8.Index = -1;
-			this.menuItemFile8.Text = "";
+			this.menuItemUnused.Index = -1;
+			this.menuItemUnused.Text = "";
 			// 
-			// menuItemOpen0
+			// menuItemUnusedSeparator
 			// 
-			this.menuItemOpen0.Index = -1;
-			this.menuItemOpen0.Text = "-";
+			this.menuItemUnusedSeparator.Index = -1;
+			this.menuItemUnusedSeparator.Text = "-";
 			// 
 			// WinForm
 			// 
