@@ -4,7 +4,7 @@ using System.Drawing;
 
 namespace Text_Viewer
 {
-    public class Class
+    public class TextWrapper
     {
         /// <summary>
         /// ArrayList of lines 
