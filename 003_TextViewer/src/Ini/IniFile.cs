@@ -42,7 +42,7 @@ namespace Ini
 		{
 			// Values longer than the 255-character buffer come back cut short.
 			StringBuilder RetVal = new StringBuilder(255);
-			int i=GetPrivateProfileString(Section, Key, Default, RetVal, 255, path);
+			GetPrivateProfileString(Section, Key, Default, RetVal, 255, path);
 			return RetVal.ToString();
 		}
 	}

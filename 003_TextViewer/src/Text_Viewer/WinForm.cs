@@ -88,7 +88,7 @@ namespace Text_Viewer
 			this.richTextBox1.ContextMenu = this.contextMenu1;
 			this.richTextBox1.Cursor = System.Windows.Forms.Cursors.Arrow;
 			this.richTextBox1.Dock = System.Windows.Forms.DockStyle.Fill;
-			this.richTextBox1.Font = new System.Drawing.Font("Andale Mono", 8.25F, ((FontStyle)(System.Drawing.FontStyle.Regular)), GraphicsUnit.Point, ((System.Byte)(0)));
+			this.richTextBox1.Font = new System.Drawing.Font("Andale Mono", 8.25F, System.Drawing.FontStyle.Regular, GraphicsUnit.Point, ((System.Byte)(0)));
 			this.richTextBox1.Location = new System.Drawing.Point(0, 0);
 			this.richTextBox1.Name = "richTextBox1";
 			this.richTextBox1.Size = new System.Drawing.Size(592, 354);
@@ -210,7 +210,7 @@ namespace Text_Viewer
 			this.AutoScaleBaseSize = new System.Drawing.Size(7, 13);
 			this.ClientSize = new System.Drawing.Size(592, 354);
 			this.Controls.Add(this.richTextBox1);
-			this.Font = new System.Drawing.Font("Courier New", 8.25F, ((FontStyle)(System.Drawing.FontStyle.Regular)), GraphicsUnit.Point, ((System.Byte)(0)));
+			this.Font = new System.Drawing.Font("Courier New", 8.25F, System.Drawing.FontStyle.Regular, GraphicsUnit.Point, ((System.Byte)(0)));
 			this.FormBorderStyle = System.Windows.Forms.FormBorderStyle.SizableToolWindow;
 			this.Icon = ((System.Drawing.Icon)(resources.GetObject("$this.Icon")));
 			this.Menu = this.mainMenu1;
@@ -464,7 +464,7 @@ namespace Text_Viewer
 				// The saved background is applied only when a saved font matched; otherwise the
 				// designer colour stays.
 				richTextBox1.BackColor=Color.FromArgb(background);
-				richTextBox1.Font=new Font(m.Groups[1].Value.ToString(), Convert.ToSingle(m.Groups[2].Value.ToString()), fs);
+				richTextBox1.Font=new Font(m.Groups[1].Value, Convert.ToSingle(m.Groups[2].Value), fs);
 			}
 		}
 	}
