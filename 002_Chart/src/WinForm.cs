@@ -94,9 +94,9 @@ namespace Chart
 
 			try
 			{
-				using (StreamReader readtodo = new StreamReader(currentFile))
+				using (StreamReader reader = new StreamReader(currentFile))
 				{
-					while ((currentLine = readtodo.ReadLine()) != null)
+					while ((currentLine = reader.ReadLine()) != null)
 						chartAL.Add(currentLine);
 				}
 			}
@@ -112,8 +112,8 @@ namespace Chart
 			int i;
 			string l;
 			int p;
-			string pS;
-			string pE;
+			string key;
+			string value;
 			int j;
 
 			for( i=0; i <chartAL.Count; i++)
@@ -123,25 +123,25 @@ namespace Chart
 				// "Data1=12.5" gives p = 6, "DATA1=" and "12.5". A line with no '=' gives p = 0,
 				// an empty key, and matches nothing below.
 				p = (l.IndexOf("=") + 1);
-				pS = l.Substring(0,p);
+				key = l.Substring(0,p);
 				// Keys are matched case-insensitively; the value keeps its own case.
-				pS = pS.ToUpper();
-				pE = l.Substring(p,(l.Length-p));
+				key = key.ToUpper();
+				value = l.Substring(p,(l.Length-p));
 
 				// Any key starting with DATA except DATACOUNT= is a value, and values pair with
 				// tags by position in file order, not by the number in the key.
-				if (pS.StartsWith("DATA") && !pS.StartsWith("DATACOUNT="))
-					dataAL.Add(pE);
-				if (pS.StartsWith("TAG"))
-					tagAL.Add(pE);
-				if (pS.StartsWith("LEGEND="))
-					chart.AxisY.Title.Text = pE;
-				if (pS.StartsWith("TYPE="))
+				if (key.StartsWith("DATA") && !key.StartsWith("DATACOUNT="))
+					dataAL.Add(value);
+				if (key.StartsWith("TAG"))
+					tagAL.Add(value);
+				if (key.StartsWith("LEGEND="))
+					chart.AxisY.Title.Text = value;
+				if (key.StartsWith("TYPE="))
 				{
 					// Only PIE, BAR and LINE are recognised; any other type leaves the bar
 					// default. Checking a radio button fires its CheckedChanged handler, which
 					// sets the gallery.
-					switch (pE.ToUpper())
+					switch (value.ToUpper())
 					{
 						case "PIE":
 							radioPie.Checked = true;
@@ -154,12 +154,12 @@ namespace Chart
 							break;
 					}
 				}
-				if (pS.StartsWith("SUBTITLE="))
-					statusBarPanel1.Text = pE;
-				if (pS.StartsWith("TITLE="))
+				if (key.StartsWith("SUBTITLE="))
+					statusBarPanel1.Text = value;
+				if (key.StartsWith("TITLE="))
 				{
-					chart.Titles[0].Text = pE;
-					this.Text = pE;
+					chart.Titles[0].Text = value;
+					this.Text = value;
 				}
 			}
 			// Every value needs a tag, since Legend[j] and Value[0,j] share an index.
