@@ -200,7 +200,7 @@ Public Class Form1Tests
         Dim main As Form1 = Nothing
         Start(Sub(form)
                   main = DirectCast(form, Form1)
-                  main.Button3.PerformClick()
+                  main.Button_SelectTemplate.PerformClick()
               End Sub,
               Sub(dialog) Choose(dialog, main.OpenFileDialog1, Folder & "ONE.TPF", "Open"),
               Sub(form)
@@ -212,7 +212,7 @@ Public Class Form1Tests
               Sub(form)
                   Assert.Equal(Folder & "copy.template", main.TextBox_Template.Text)
                   Assert.Equal(IO.File.ReadAllText(Folder & "ONE.TPF"), IO.File.ReadAllText(Folder & "copy.template"))
-                  main.Button7.PerformClick()
+                  main.Button_ChangePath.PerformClick()
               End Sub,
               Sub(dialog)
                   main.FolderBrowserDialog1.SelectedPath = Other.TrimEnd("/"c)
@@ -232,7 +232,7 @@ Public Class Form1Tests
         Environment.SetEnvironmentVariable("EDITOR", "sed -i s/alpha/gamma/")
         Start(Sub(form)
                   Dim main = DirectCast(form, Form1)
-                  main.Button4.PerformClick()
+                  main.Button_EditTemplate.PerformClick()
                   For wait = 1 To 100
                       If IO.File.ReadAllText(Folder & "USER.TEMPLATE").Contains("gamma") Then Exit For
                       Thread.Sleep(100)

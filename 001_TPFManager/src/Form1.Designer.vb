@@ -40,11 +40,11 @@ Partial Class Form1
         Me.Panel1 = New System.Windows.Forms.Panel()
         Me.Button_TPFtoTemplate = New System.Windows.Forms.Button()
         Me.Label2 = New System.Windows.Forms.Label()
-        Me.Button7 = New System.Windows.Forms.Button()
+        Me.Button_ChangePath = New System.Windows.Forms.Button()
         Me.TextBox_Path = New System.Windows.Forms.TextBox()
-        Me.Button4 = New System.Windows.Forms.Button()
+        Me.Button_EditTemplate = New System.Windows.Forms.Button()
         Me.Label1 = New System.Windows.Forms.Label()
-        Me.Button3 = New System.Windows.Forms.Button()
+        Me.Button_SelectTemplate = New System.Windows.Forms.Button()
         Me.TextBox_Template = New System.Windows.Forms.TextBox()
         Me.SaveFileDialog1 = New System.Windows.Forms.SaveFileDialog()
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
@@ -199,11 +199,11 @@ Partial Class Form1
         '
         Me.Panel1.Controls.Add(Me.Button_TPFtoTemplate)
         Me.Panel1.Controls.Add(Me.Label2)
-        Me.Panel1.Controls.Add(Me.Button7)
+        Me.Panel1.Controls.Add(Me.Button_ChangePath)
         Me.Panel1.Controls.Add(Me.TextBox_Path)
-        Me.Panel1.Controls.Add(Me.Button4)
+        Me.Panel1.Controls.Add(Me.Button_EditTemplate)
         Me.Panel1.Controls.Add(Me.Label1)
-        Me.Panel1.Controls.Add(Me.Button3)
+        Me.Panel1.Controls.Add(Me.Button_SelectTemplate)
         Me.Panel1.Controls.Add(Me.TextBox_Template)
         Me.Panel1.Dock = System.Windows.Forms.DockStyle.Bottom
         Me.Panel1.Location = New System.Drawing.Point(8, 355)
@@ -230,15 +230,15 @@ Partial Class Form1
         Me.Label2.TabIndex = 22
         Me.Label2.Text = "Path to TPF Files:"
         '
-        'Button7
+        'Button_ChangePath
         '
-        Me.Button7.Location = New System.Drawing.Point(230, 55)
-        Me.Button7.Name = "Button7"
-        Me.Button7.Size = New System.Drawing.Size(75, 23)
-        Me.Button7.TabIndex = 21
-        Me.Button7.Text = "Change"
-        Me.ToolTip1.SetToolTip(Me.Button7, "Change the current path to the TPF files")
-        Me.Button7.UseVisualStyleBackColor = True
+        Me.Button_ChangePath.Location = New System.Drawing.Point(230, 55)
+        Me.Button_ChangePath.Name = "Button_ChangePath"
+        Me.Button_ChangePath.Size = New System.Drawing.Size(75, 23)
+        Me.Button_ChangePath.TabIndex = 21
+        Me.Button_ChangePath.Text = "Change"
+        Me.ToolTip1.SetToolTip(Me.Button_ChangePath, "Change the current path to the TPF files")
+        Me.Button_ChangePath.UseVisualStyleBackColor = True
         '
         'TextBox_Path
         '
@@ -249,15 +249,15 @@ Partial Class Form1
         Me.TextBox_Path.TabIndex = 20
         Me.TextBox_Path.Text = "C:\TWS"
         '
-        'Button4
+        'Button_EditTemplate
         '
-        Me.Button4.Location = New System.Drawing.Point(311, 16)
-        Me.Button4.Name = "Button4"
-        Me.Button4.Size = New System.Drawing.Size(75, 23)
-        Me.Button4.TabIndex = 19
-        Me.Button4.Text = "Edit"
-        Me.ToolTip1.SetToolTip(Me.Button4, "Edit TEMPLATE file in NOTEPAD")
-        Me.Button4.UseVisualStyleBackColor = True
+        Me.Button_EditTemplate.Location = New System.Drawing.Point(311, 16)
+        Me.Button_EditTemplate.Name = "Button_EditTemplate"
+        Me.Button_EditTemplate.Size = New System.Drawing.Size(75, 23)
+        Me.Button_EditTemplate.TabIndex = 19
+        Me.Button_EditTemplate.Text = "Edit"
+        Me.ToolTip1.SetToolTip(Me.Button_EditTemplate, "Edit TEMPLATE file in NOTEPAD")
+        Me.Button_EditTemplate.UseVisualStyleBackColor = True
         '
         'Label1
         '
@@ -268,15 +268,15 @@ Partial Class Form1
         Me.Label1.TabIndex = 18
         Me.Label1.Text = "Template File:"
         '
-        'Button3
+        'Button_SelectTemplate
         '
-        Me.Button3.Location = New System.Drawing.Point(230, 16)
-        Me.Button3.Name = "Button3"
-        Me.Button3.Size = New System.Drawing.Size(75, 23)
-        Me.Button3.TabIndex = 17
-        Me.Button3.Text = "Select"
-        Me.ToolTip1.SetToolTip(Me.Button3, "Select a TEMPLATE file")
-        Me.Button3.UseVisualStyleBackColor = True
+        Me.Button_SelectTemplate.Location = New System.Drawing.Point(230, 16)
+        Me.Button_SelectTemplate.Name = "Button_SelectTemplate"
+        Me.Button_SelectTemplate.Size = New System.Drawing.Size(75, 23)
+        Me.Button_SelectTemplate.TabIndex = 17
+        Me.Button_SelectTemplate.Text = "Select"
+        Me.ToolTip1.SetToolTip(Me.Button_SelectTemplate, "Select a TEMPLATE file")
+        Me.Button_SelectTemplate.UseVisualStyleBackColor = True
         '
         'TextBox_Template
         '
@@ -323,11 +323,11 @@ Partial Class Form1
     Friend WithEvents Button_Rebuild As System.Windows.Forms.Button
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
     Friend WithEvents Label2 As System.Windows.Forms.Label
-    Friend WithEvents Button7 As System.Windows.Forms.Button
+    Friend WithEvents Button_ChangePath As System.Windows.Forms.Button
     Friend WithEvents TextBox_Path As System.Windows.Forms.TextBox
-    Friend WithEvents Button4 As System.Windows.Forms.Button
+    Friend WithEvents Button_EditTemplate As System.Windows.Forms.Button
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents Button3 As System.Windows.Forms.Button
+    Friend WithEvents Button_SelectTemplate As System.Windows.Forms.Button
     Friend WithEvents TextBox_Template As System.Windows.Forms.TextBox
     Friend WithEvents Button_ReadTPFs As System.Windows.Forms.Button
     Friend WithEvents Button_TPFtoTemplate As System.Windows.Forms.Button

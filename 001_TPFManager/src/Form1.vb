@@ -103,7 +103,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+    Private Sub Button_SelectTemplate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_SelectTemplate.Click
         OpenFileDialog1.Filter = "TPF Template (*.template)|*.template"
         OpenFileDialog1.FileName = "user.template"
         If OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
@@ -111,7 +111,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub Button_EditTemplate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
+    Private Sub Button_EditTemplate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_EditTemplate.Click
         Try
             ' This call does not wait, so the list is not reread after the template is edited.
             Shell("notepad """ & TextBox_Template.Text & """", AppWinStyle.NormalFocus)
@@ -120,7 +120,7 @@ Public Class Form1
         End Try
     End Sub
 
-    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
+    Private Sub Button_ChangePath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_ChangePath.Click
         FolderBrowserDialog1.SelectedPath = TextBox_Path.Text
         If FolderBrowserDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
             TextBox_Path.Text = FolderBrowserDialog1.SelectedPath
