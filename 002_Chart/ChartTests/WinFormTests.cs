@@ -51,7 +51,7 @@ public class WinFormTests
 					Ui.Field<RadioButton>(form, button.Item1).PerformClick();
 					Assert.Equal(button.Item2, chart.Gallery);
 				}
-				CheckBox threeD = Ui.Field<CheckBox>(form, "checkbox3D"), grid = Ui.Field<CheckBox>(form, "checkBox1");
+				CheckBox threeD = Ui.Field<CheckBox>(form, "checkbox3D"), grid = Ui.Field<CheckBox>(form, "checkboxGrid");
 				threeD.Checked = true;
 				grid.Checked = true;
 				Assert.True(chart.Chart3D && chart.AxisX.Gridlines);

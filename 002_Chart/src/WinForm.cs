@@ -28,7 +28,7 @@ namespace Chart
 		private System.Windows.Forms.CheckBox checkbox3D;
 		private SoftwareFX.ChartFX.Lite.Chart chart;
 		private System.Windows.Forms.RadioButton radioArea;
-		private System.Windows.Forms.CheckBox checkBox1;
+		private System.Windows.Forms.CheckBox checkboxGrid;
 		private System.Windows.Forms.StatusBar statusBar;
 		private System.Windows.Forms.StatusBarPanel statusBarPanel1;
 
@@ -187,9 +187,9 @@ namespace Chart
 			chart.CloseData(SoftwareFX.ChartFX.Lite.COD.Values);
 		}
 
-		private void checkBox1_CheckedChanged(object sender, System.EventArgs e)
+		private void checkboxGrid_CheckedChanged(object sender, System.EventArgs e)
 		{
-			chart.AxisX.Gridlines = checkBox1.Checked;
+			chart.AxisX.Gridlines = checkboxGrid.Checked;
 		}
 
 		protected override void Dispose( bool disposing )
@@ -212,7 +212,7 @@ namespace Chart
 		{
 			System.Resources.ResourceManager resources = new System.Resources.ResourceManager(typeof(WinForm));
 			this.panel1 = new System.Windows.Forms.Panel();
-			this.checkBox1 = new System.Windows.Forms.CheckBox();
+			this.checkboxGrid = new System.Windows.Forms.CheckBox();
 			this.checkbox3D = new System.Windows.Forms.CheckBox();
 			this.groupBox1 = new System.Windows.Forms.GroupBox();
 			this.radioArea = new System.Windows.Forms.RadioButton();
@@ -229,7 +229,7 @@ namespace Chart
 			// 
 			// panel1
 			// 
-			this.panel1.Controls.Add(this.checkBox1);
+			this.panel1.Controls.Add(this.checkboxGrid);
 			this.panel1.Controls.Add(this.checkbox3D);
 			this.panel1.Controls.Add(this.groupBox1);
 			this.panel1.Dock = System.Windows.Forms.DockStyle.Bottom;
@@ -238,13 +238,13 @@ namespace Chart
 			this.panel1.Size = new System.Drawing.Size(592, 72);
 			this.panel1.TabIndex = 0;
 			// 
-			// checkBox1
+			// checkboxGrid
 			// 
-			this.checkBox1.Location = new System.Drawing.Point(352, 8);
-			this.checkBox1.Name = "checkBox1";
-			this.checkBox1.TabIndex = 4;
-			this.checkBox1.Text = "Vertical Grid";
-			this.checkBox1.CheckedChanged += new System.EventHandler(this.checkBox1_CheckedChanged);
+			this.checkboxGrid.Location = new System.Drawing.Point(352, 8);
+			this.checkboxGrid.Name = "checkboxGrid";
+			this.checkboxGrid.TabIndex = 4;
+			this.checkboxGrid.Text = "Vertical Grid";
+			this.checkboxGrid.CheckedChanged += new System.EventHandler(this.checkboxGrid_CheckedChanged);
 			// 
 			// checkbox3D
 			// 
